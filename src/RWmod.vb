@@ -55,10 +55,9 @@ Module RWmod
     ' as record n of the target at the new length: the old bytes as they are, padded with spaces or
     ' cut. The target is written anew, or added to at its end. A missing first source writes nothing.
     Private Sub ConvertRecords(ByVal toFile As String, ByVal newLn As Integer, ByVal append As Boolean, ByVal fromFile As String, ByVal oldLn As Integer, Optional ByVal fromFile2 As String = "", Optional ByVal oldLn2 As Integer = 0)
-        If Not File.Exists(fromFile) Then Exit Sub
-        Dim first As Byte() = File.ReadAllBytes(fromFile)
-        Dim second As Byte() = New Byte() {}
-        If fromFile2 <> "" AndAlso File.Exists(fromFile2) Then second = File.ReadAllBytes(fromFile2)
+        Dim first As Byte() = ReadOld(fromFile)
+        If first Is Nothing Then Exit Sub
+        Dim second As Byte() = If(ReadOld(fromFile2), New Byte() {})
         Dim rec(newLn - 1) As Byte
         Using target As New FileStream(toFile, If(append, FileMode.Append, FileMode.Create))
             For r As Integer = 0 To (first.Length + oldLn - 1) \ oldLn - 1
@@ -71,6 +70,16 @@ Module RWmod
             Next
         End Using
     End Sub
+
+    ' The whole old file, or Nothing where it is missing or not named. A path written with \ is
+    ' opened as this machine maps it.
+    Private Function ReadOld(ByVal fileName As String) As Byte()
+        Try
+            Return File.ReadAllBytes(fileName)
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
 
     Private Sub PutPart(ByVal source As Byte(), ByVal start As Integer, ByVal ln As Integer, ByVal rec As Byte(), ByVal at As Integer)
         Dim count As Integer = Math.Min(Math.Min(ln, source.Length - start), rec.Length - at)

@@ -349,10 +349,9 @@ retry:
     End Sub
 
     Private Sub v14to15But_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles v14to15But.Click
-        frompath = UCase(Trim(FPathbox.Text))
-        ' frompath is already upper-cased, so NetPath is upper-cased too, which makes the
-        ' comparison ignore case.
-        If UCase(NetPath) = frompath Then
+        frompath = Trim(FPathbox.Text)
+        ' Both paths are upper-cased, which makes the comparison ignore case.
+        If UCase(NetPath) = UCase(frompath) Then
             MsgBox("Folder Paths can not be the same", MsgBoxStyle.Critical, "Path Error")
             Exit Sub
         End If
@@ -411,7 +410,7 @@ retry:
             ProgressBar1.Refresh()
             Application.DoEvents()
         Next solo1
-        File.Create(NetPath & Format(Date.Now, "0 d-M-yy updated from 14.ddd"))
+        File.Create(NetPath & Format(Date.Now, "0 d-M-yy 'updated from 14'.ddd"))
         On Error Resume Next
         ' This takes the third and fourth characters of dateyear and goes three back. Format "00"
         ' keeps two digits, so 7 becomes "07" and the pattern matches names like "??-07-???" plus
@@ -493,8 +492,8 @@ NOFILE12:
         OpenFileDialog1.FileName = ""
         OpenFileDialog1.Filter = "DAT Files (*.dat)|*.dat|All files (*.*)|*.*"
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-            ' This keeps the folder of the chosen file, including the trailing backslash.
-            frompath = Trim(OpenFileDialog1.FileName.Substring(0, OpenFileDialog1.FileName.LastIndexOf("\") + 1))
+            ' This keeps the folder of the chosen file, including the trailing separator.
+            frompath = Trim(OpenFileDialog1.FileName.Substring(0, OpenFileDialog1.FileName.LastIndexOfAny("\/") + 1))
             FPathbox.Text = frompath
         End If
         ' The file dialog can change the current directory, so it is restored afterwards.
