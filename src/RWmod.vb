@@ -71,12 +71,15 @@ Module RWmod
         End Using
     End Sub
 
-    ' The whole old file, or Nothing where it is missing or not named. A path written with \ is
-    ' opened as this machine maps it.
+    ' The whole old file, or Nothing where it is missing or not named; a file that is there but
+    ' can't be read raises its error. A path written with \ is opened as this machine maps it.
     Private Function ReadOld(ByVal fileName As String) As Byte()
+        If fileName = "" Then Return Nothing
         Try
             Return File.ReadAllBytes(fileName)
-        Catch ex As Exception
+        Catch ex As FileNotFoundException
+            Return Nothing
+        Catch ex As DirectoryNotFoundException
             Return Nothing
         End Try
     End Function

@@ -110,9 +110,9 @@ retry:
         OkImportBut.Enabled = False
         BrowseBut.Enabled = False
         Panel1.Visible = True
-        ' From here every failing conversion or copy is skipped silently, and the progress bar
-        ' still advances.
-        On Error Resume Next
+        ' From here a failing conversion or copy jumps to NOFILE13, which tells of it. OK skips it
+        ' and goes on, Cancel stops the import.
+        On Error GoTo NOFILE13
         'CUSTOMERS
         FileListBox1.Pattern = "ACTNAM.AB1"
         ' Selecting an item is what makes FileListBox1.Text return that file name. Changing
@@ -274,7 +274,7 @@ retry:
         Me.Refresh()
         Application.DoEvents()
         ' PARTREC
-        On Error Resume Next
+        On Error GoTo NOFILE13
         Directory.CreateDirectory(NetPath & "Pictures\")
         FileListBox1.Pattern = "*.pb9"
         For i = 0 To FileListBox1.Items.Count - 1
@@ -318,7 +318,7 @@ retry:
         Me.Refresh()
         Application.DoEvents()
 
-        On Error Resume Next
+        On Error GoTo NOFILE13
         FileCopy(frompath & "garronex.dat", NetPath & "garronex.dat")
         Directory.CreateDirectory(NetPath & "docman\")
         ' From here the list points at docman and then Pictures, no longer at frompath.
@@ -332,7 +332,7 @@ retry:
         ProgressBar1.Value = 95
         Me.Refresh()
         Application.DoEvents()
-        On Error Resume Next
+        On Error GoTo NOFILE13
         FileListBox1.Path = frompath & "Pictures\"
         FileListBox1.Pattern = "*.*"
         For i = 0 To FileListBox1.Items.Count - 1
@@ -346,6 +346,12 @@ retry:
         MsgBox("All Files have been copied")
         RWmod.loadprogram("Menu.exe", 0, 0)
         End
+
+NOFILE13:
+        Rub = " Error in import File " + Chr(13) + frompath & Trim(FileListBox1.Text) + Chr(13) + Err.Description
+        If MsgBox(Rub, MsgBoxStyle.Critical + MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
+        ' OK continues after the statement that raised the error.
+        Resume Next
     End Sub
 
     Private Sub v14to15But_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles v14to15But.Click
@@ -358,7 +364,7 @@ retry:
         ' This takes the character just before the trailing backslash as the company number. For
         ' example, "X:\DATA\COMPANY3\" gives 3. It only matches single-digit company numbers and
         ' paths that end in a separator.
-        If Val(Mid(frompath, Len(frompath) - 1, 1)) <> Val(Utilfile0.CompanyNum0) Then
+        If Val(Mid(Strings.Right(frompath, 2), 1, 1)) <> Val(Utilfile0.CompanyNum0) Then
             If MsgBox("The Company numbers are not the same is this ok" + Chr(13) + "From: " & frompath & Chr(13) & "  To  : " & UCase(NetPath), MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Check Path") = vbNo Then Exit Sub
         End If
         Dim utilpin As New System.IO.FileInfo(frompath & "catnames.fil")
@@ -477,7 +483,7 @@ THEEND:
 
 NOFILE12:
         Rub = " Error in copy File " + Chr(13) + frompath & Trim(FileListBox1.Text) + "  to  " & NetPath & Trim(FileListBox1.Text) + Chr(13) + Err.Description
-        If MsgBox(Rub, MsgBoxStyle.Critical + MsgBoxStyle.OkCancel Or MsgBoxStyle.Question) = MsgBoxResult.Cancel Then
+        If MsgBox(Rub, MsgBoxStyle.Critical + MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
             GoTo THEEND
         End If
         ' This continues after the statement that raised the error, not at the start of the loop.

@@ -93,6 +93,38 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub UnreadableOldFileIsToldAndCancelStopsTheImport()
+        File.WriteAllText(Named("ACTNAM.AB1"), "c1")
+        frompath = folder & Path.DirectorySeparatorChar
+        NetPath = frompath
+        Dim told As Integer = 0
+        Using held As New FileStream(Named("ACTNAM.AB1"), FileMode.Open, FileAccess.Read, FileShare.None),
+              form As New importForm, answer As New Timer With {.Interval = 100}
+            form.FileListBox1.Path = frompath
+            AddHandler answer.Tick, Sub()
+                                        ' At 100 the import says all was copied and then ends the program, and
+                                        ' this run with it: it fails the run instead.
+                                        If form.ProgressBar1.Value = 100 Then
+                                            Console.WriteLine("FAIL: the import said all files were copied after a failed conversion")
+                                            Environment.Exit(1)
+                                        End If
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                            If box IsNot form Then
+                                                told += 1
+                                                box.Close()
+                                            End If
+                                        Next
+                                    End Sub
+            answer.Start()
+            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.OkImportBut, {EventArgs.Empty})
+            answer.Stop()
+            Assert.Equal(1, told)
+            Assert.Equal(0, form.ProgressBar1.Value)
+        End Using
+        Assert.False(File.Exists(Named("ANamedata.bw1")))
+    End Sub
+
+    <Fact>
     Public Sub MissingSourceLeavesTargetAsItWas()
         File.WriteAllText(Named("credrec.led"), "kept")
         RWmod.credFiles(Named("credrec.ab0"), Named("credrec.led"), 0, 4, 8)
