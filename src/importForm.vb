@@ -4,7 +4,7 @@ Public Class importForm
     Dim ver As Integer
 
     Private Sub importForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim PIN As New DirectoryInfo("c:\")
+        Dim cDrive As New DirectoryInfo("c:\")
         Dim myfile As String
 
         myfile = "Util.fil"
@@ -43,7 +43,7 @@ Public Class importForm
         winxP = Val(Utilfile0.windowsXP0)
         ' Without a C: drive, frompath keeps whatever value it already had when the list is
         ' pointed at it.
-        If PIN.Exists = False Then
+        If cDrive.Exists = False Then
             MsgBox("No C: Drive was found import may not be able to be done ", MsgBoxStyle.SystemModal + MsgBoxStyle.Critical)
         Else
             frompath = "c:\"
@@ -367,10 +367,10 @@ NOFILE13:
         If Val(Mid(Strings.Right(frompath, 2), 1, 1)) <> Val(Utilfile0.CompanyNum0) Then
             If MsgBox("The Company numbers are not the same is this ok" + Chr(13) + "From: " & frompath & Chr(13) & "  To  : " & UCase(NetPath), MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Check Path") = vbNo Then Exit Sub
         End If
-        Dim utilpin As New System.IO.FileInfo(frompath & "catnames.fil")
-        If utilpin.Exists = False Then
+        Dim catnames As New FileInfo(frompath & "catnames.fil")
+        If catnames.Exists = False Then
             If MsgBox("The Folder Path may not be right as 'catnames.fil' is not found, is this ok" + Chr(13) + "From: " & frompath & Chr(13) & "  To  : " & UCase(NetPath), MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Check Path") = vbNo Then Exit Sub
-            utilpin = Nothing
+            catnames = Nothing
         End If
 
         On Error Resume Next
@@ -386,7 +386,7 @@ NOFILE13:
         If firstmonth < 1 Or firstmonth > 12 Then firstmonth = Val(InputBox("Input the number of the first Month" & Chr(13) & "of your financial year?", "Year Start", "7"))
         If firstmonth < 1 Or firstmonth > 12 Then firstmonth = 7
         TaxYearSet()
-        Dim solo1 As Integer
+        Dim i As Integer
         Dim Rub As String = ""
         Dim Rub1 As String = ""
         Dim taxyear0 As Integer
@@ -406,16 +406,16 @@ NOFILE13:
         FileListBox1.Pattern = Rub1
         counterlabel.Text = "Coping Data Files"
         FileListBox1.Refresh()
-        For solo1 = 0 To FileListBox1.Items.Count - 1
-            FileListBox1.SetSelected(solo1, True)
+        For i = 0 To FileListBox1.Items.Count - 1
+            FileListBox1.SetSelected(i, True)
             My.Computer.FileSystem.CopyFile(frompath & Trim(FileListBox1.Text), NetPath & Trim(FileListBox1.Text), True)
-            ' Progress for this loop runs from 10 to 60. For example, with 200 files and solo1 =
+            ' Progress for this loop runs from 10 to 60. For example, with 200 files and i =
             ' 99, 50 / (200 / 100) = 25, so the bar shows 35. The last file always lands on 60. An
             ' empty folder skips the loop.
-            ProgressBar1.Value = 10 + 50 / (FileListBox1.Items.Count / (solo1 + 1))
+            ProgressBar1.Value = 10 + 50 / (FileListBox1.Items.Count / (i + 1))
             ProgressBar1.Refresh()
             Application.DoEvents()
-        Next solo1
+        Next i
         File.Create(NetPath & Format(Date.Now, "0 d-M-yy 'updated from 14'.ddd"))
         On Error Resume Next
         ' This takes the third and fourth characters of dateyear and goes three back. Format "00"
@@ -440,15 +440,15 @@ NOFILE13:
         FileListBox1.Refresh()
         Application.DoEvents()
         On Error GoTo NOFILE12
-        For solo1 = 0 To FileListBox1.Items.Count - 1
-            FileListBox1.SetSelected(solo1, True)
+        For i = 0 To FileListBox1.Items.Count - 1
+            FileListBox1.SetSelected(i, True)
             My.Computer.FileSystem.CopyFile(frompath & "docman\" & Trim(FileListBox1.Text), NetPath & "docman\" & Trim(FileListBox1.Text), True)
-            ' Same scaling as the data loop, over the 60 to 80 band. With 40 documents and solo1 =
+            ' Same scaling as the data loop, over the 60 to 80 band. With 40 documents and i =
             ' 9 this gives 60 + 20 / 4 = 65.
-            ProgressBar1.Value = 60 + 20 / (FileListBox1.Items.Count / (solo1 + 1))
+            ProgressBar1.Value = 60 + 20 / (FileListBox1.Items.Count / (i + 1))
             ProgressBar1.Refresh()
             Application.DoEvents()
-        Next solo1
+        Next i
         ProgressBar1.Value = 80
         Me.Refresh()
         Application.DoEvents()
@@ -460,14 +460,14 @@ NOFILE13:
         FileListBox1.Path = frompath & "Pictures\"
         FileListBox1.Pattern = "*.*"
         On Error GoTo NOFILE12
-        For solo1 = 0 To FileListBox1.Items.Count - 1
-            FileListBox1.SetSelected(solo1, True)
+        For i = 0 To FileListBox1.Items.Count - 1
+            FileListBox1.SetSelected(i, True)
             My.Computer.FileSystem.CopyFile(frompath & "Pictures\" & Trim(FileListBox1.Text), NetPath & "Pictures\" & Trim(FileListBox1.Text), True)
             ' Same scaling over the 80 to 100 band, so the last picture sets exactly 100.
-            ProgressBar1.Value = 80 + 20 / (FileListBox1.Items.Count / (solo1 + 1))
+            ProgressBar1.Value = 80 + 20 / (FileListBox1.Items.Count / (i + 1))
             ProgressBar1.Refresh()
             Application.DoEvents()
-        Next solo1
+        Next i
         ProgressBar1.Value = 100
         Me.Refresh()
         Rub = "ALL FILES HAVE BEEN COPIED !     " + Chr(13) + Chr(13) + "Please check the computer numbers" + Chr(13) + "on all computers are set to " + Chr(13) + "the same numbers as in version 14" + Chr(13) + Chr(13) + "NOW UNINSTALL VERSION 14 USING WINDOWS 'REMOVE PROGRAMS'"
@@ -514,7 +514,7 @@ NOFILE12:
     Private Sub oldverBut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles oldverBut.Click
         Dim newpath As String = "C:\BW12Data\"
 
-        Dim i14Process As System.Diagnostics.Process
+        Dim oldVerInProcess As System.Diagnostics.Process
         oldverBut.Enabled = False
         On Error Resume Next
         ' This clears the working folder before the helper program fills it. Missing files are
@@ -531,13 +531,13 @@ NOFILE12:
         Rub = newpath & "OldVerIn.exe"
 
         On Error GoTo noprogram
-        i14Process = New System.Diagnostics.Process()
-        i14Process.StartInfo.FileName = Rub
-        i14Process.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+        oldVerInProcess = New System.Diagnostics.Process()
+        oldVerInProcess.StartInfo.FileName = Rub
+        oldVerInProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
         ' Start does not wait for the helper to finish. Dispose releases the handle without
         ' stopping the process.
-        i14Process.Start()
-        i14Process.Dispose()
+        oldVerInProcess.Start()
+        oldVerInProcess.Dispose()
         Application.DoEvents()
         ' The list now shows the working folder that step 3 reads from.
         FileListBox1.Pattern = "GARRONEX.DAT;lhead.fil"
