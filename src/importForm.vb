@@ -5,11 +5,8 @@ Public Class importForm
 
     Private Sub importForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim cDrive As New DirectoryInfo("c:\")
-        Dim myfile As String
 
-        myfile = "Util.fil"
-
-        RWmod.loadNoPath(myfile, 0, 1, 2, utln)
+        RWmod.loadNoPath("Util.fil", 0, 1, 2, utln)
         computer = Trim(Utilfile0.ComputerNum0)
         ' Only company numbers 1 to 5 set NetPath and bizName. Any other value leaves them as they
         ' were.
@@ -51,8 +48,7 @@ Public Class importForm
         FileListBox1.Path = frompath
         ' The semicolon lists two patterns for the same listing.
         FileListBox1.Pattern = "GARRONEX.DAT;lhead.fil"
-        Dim myfile1 As String = "pinSetup" & computer & ".fil"
-        RWmod.loadone(myfile1, 0, 1, 26, pinsetupln)
+        RWmod.loadone("pinSetup" & computer & ".fil", 0, 1, 26, pinsetupln)
         ' This places the progress panel over the step buttons.
         Panel1.Left = 203
         Panel1.Top = 129
@@ -378,8 +374,7 @@ NOFILE13:
         Panel1.Visible = True
         folderPanel.Visible = False
         FileListBox1.Visible = True
-        Dim fln As String = frompath & "AllSetup.fil"
-        RWmod.loadNoPath(fln, 0, 1, 6, SUln)
+        RWmod.loadNoPath(frompath & "AllSetup.fil", 0, 1, 6, SUln)
         firstmonth = Val(AllSetup0.startmonth0)
         ' firstmonth comes from the old setup file first, then from the user, then falls back to
         ' 7. TaxYearSet needs it in 1 to 12.
@@ -388,7 +383,6 @@ NOFILE13:
         TaxYearSet()
         Dim i As Integer
         Dim Rub As String = ""
-        Dim Rub1 As String = ""
         Dim taxyear0 As Integer
         ProgressBar1.Visible = True
         ProgressBar1.Value = 10
@@ -396,14 +390,13 @@ NOFILE13:
         Application.DoEvents()
         Me.Refresh()
         Application.DoEvents()
-        Rub1 = "*.*"
         On Error Resume Next
         Kill(frompath & ".pb?")
         ' From here a failed copy jumps to NOFILE12. OK resumes at the statement after the
         ' failure, so that file is skipped and the loop goes on. Cancel leaves through THEEND.
         On Error GoTo NOFILE12
         FileListBox1.Path = frompath
-        FileListBox1.Pattern = Rub1
+        FileListBox1.Pattern = "*.*"
         counterlabel.Text = "Coping Data Files"
         FileListBox1.Refresh()
         For i = 0 To FileListBox1.Items.Count - 1
@@ -520,9 +513,9 @@ NOFILE12:
         ' This clears the working folder before the helper program fills it. Missing files are
         ' ignored under Resume Next.
         Directory.CreateDirectory(newpath)
-        Kill("C:\BW12Data\*.*")
-        Kill("C:\BW12Data\docman\*.*")
-        Kill("C:\BW12Data\pictures\*.*")
+        Kill(newpath & "*.*")
+        Kill(newpath & "docman\*.*")
+        Kill(newpath & "pictures\*.*")
         FileCopy(CurDir() & "\garronex.dat", newpath & "GARRONEX.DAT")
         FileCopy(CurDir() & "\OldVerIn.exe", newpath & "OldVerIn.exe")
         frompath = newpath
