@@ -270,7 +270,6 @@ retry:
         Me.Refresh()
         Application.DoEvents()
         ' PARTREC
-        On Error GoTo NOFILE13
         Directory.CreateDirectory(NetPath & "Pictures\")
         FileListBox1.Pattern = "*.pb9"
         For i = 0 To FileListBox1.Items.Count - 1
@@ -314,7 +313,6 @@ retry:
         Me.Refresh()
         Application.DoEvents()
 
-        On Error GoTo NOFILE13
         FileCopy(frompath & "garronex.dat", NetPath & "garronex.dat")
         Directory.CreateDirectory(NetPath & "docman\")
         ' From here the list points at docman and then Pictures, no longer at frompath.
@@ -328,7 +326,6 @@ retry:
         ProgressBar1.Value = 95
         Me.Refresh()
         Application.DoEvents()
-        On Error GoTo NOFILE13
         FileListBox1.Path = frompath & "Pictures\"
         FileListBox1.Pattern = "*.*"
         For i = 0 To FileListBox1.Items.Count - 1
