@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' Reads the suite's setup records, starts its other programs and opens the help, and converts the
 ' old data files record by record into the new ones.
 Module RWmod

@@ -1,7 +1,5 @@
 ' Stand-in for the FileListBox of the VB6 compatibility library, which is not to be had here:
 ' a ListBox that lists the names of the files in Path that match Pattern.
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Public Class FileListBox
     Inherits ListBox
