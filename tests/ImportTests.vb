@@ -1,4 +1,4 @@
-' The jobs' own code in RWmod, GlobalMod and PasswordForm, called as the import form calls it.
+' RWmod, GlobalMod, PasswordForm and STEP 3 part 2 of importForm, called as the import form calls them.
 Public Class ImportTests
     Implements IDisposable
 
